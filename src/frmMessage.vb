@@ -1,0 +1,3 @@
+Public Class frmMessage
+
+End Class
