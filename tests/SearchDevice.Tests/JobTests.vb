@@ -54,6 +54,8 @@ Public Class JobTests
                                                                    Select connect.Controls.Find(name & i, True)(0).Text).
                                                                    Concat({connect.SocketTimeout_txt.Text, connect.NetbiosName_txt.Text.TrimEnd(ChrW(0))}).ToArray()
                                                          status = (From item As ToolStripItem In connect.StatusBarDevice.Items Select item.Text).ToArray()
+                                                         Assert.Equal(New Drawing.Size(16, 16), connect.ModbusAddress_btn.Image.Size)
+                                                         Assert.Equal(New Drawing.Size(16, 16), connect.NetbiosName_btn.Image.Size)
                                                      End Sub)
                       Assert.Equal({"Connected"}, shown)
                   End Sub)
