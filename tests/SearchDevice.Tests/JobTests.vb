@@ -48,19 +48,20 @@ Public Class JobTests
         Encoding.ASCII.GetBytes("BENCH-7" & New String(ChrW(0), 10)).CopyTo(Stub.Eeprom, &H9C)
         Encoding.ASCII.GetBytes("1234").CopyTo(Stub.Eeprom, &HB9)
         Dim fields, status As String()
+        Dim pencils As Drawing.Image()
         Searching(Sub(search)
                       Dim shown = Connecting(search, Sub(connect)
                                                          fields = (From name In {"IPAddress_txt", "SubnetMask_txt", "Gateway_txt"}, i In {1, 2, 3, 4}
                                                                    Select connect.Controls.Find(name & i, True)(0).Text).
                                                                    Concat({connect.SocketTimeout_txt.Text, connect.NetbiosName_txt.Text.TrimEnd(ChrW(0))}).ToArray()
                                                          status = (From item As ToolStripItem In connect.StatusBarDevice.Items Select item.Text).ToArray()
-                                                         Assert.Equal(New Drawing.Size(16, 16), connect.ModbusAddress_btn.Image.Size)
-                                                         Assert.Equal(New Drawing.Size(16, 16), connect.NetbiosName_btn.Image.Size)
+                                                         pencils = {connect.ModbusAddress_btn.Image, connect.NetbiosName_btn.Image}
                                                      End Sub)
                       Assert.Equal({"Connected"}, shown)
                   End Sub)
         Assert.Equal({"127", "0", "0", "1", "255", "255", "255", "0", "127", "0", "0", "254", "1234", "BENCH-7"}, fields)
         Assert.Equal({"127.0.0.1", "Modbus Address: " & Stub.ModbusAddress, "Connected", "Release", "Run"}, status)
+        Assert.All(pencils, Sub(image) Assert.Equal(New Drawing.Size(16, 16), image.Size))
     End Sub
 
     <Fact>
