@@ -117,12 +117,6 @@ Public Class Controller
                     HoldingRegisters(start) = count
                     If start = 6 Then ModbusAddress = pdu(4)
                     Return pdu
-                Case &H10
-                    If start + count > HoldingRegisters.Length Then Return Fault(pdu(0), 2)
-                    For register = 0 To count - 1
-                        HoldingRegisters(start + register) = pdu(6 + 2 * register) * 256 + pdu(7 + 2 * register)
-                    Next
-                    Return pdu.Take(5).ToArray()
                 Case &H14
                     ' 2 read or 4 write, a 3-byte address, a byte count, and for a write the bytes.
                     Dim address = pdu(2) * 65536 + pdu(3) * 256 + pdu(4)
