@@ -50,10 +50,13 @@ Public Class Generic
                     End If
 
                 Catch ex As Exception
-                    ' On any exception the result is "" and isConnected is left unchanged. Modes
-                    ' other than SocketTcp also return "", and the serial parameters are not used.
+                    ' On any exception the result is "", the client is closed and isConnected is
+                    ' False. Modes other than SocketTcp also return "", and the serial parameters
+                    ' are not used.
                     Console.WriteLine(ex.ToString)
                     MessageBox.Show(ex.ToString)
+                    TcpClient.Close()
+                    isConnected = False
                 End Try
 
         End Select
@@ -166,13 +169,14 @@ Public Class Generic
     End Property
     ''' <summary>
     ''' This always reports "Disconnected", even when closing throws. The serial port is cleared,
-    ''' but TcpClient is only closed and kept.
+    ''' but TcpClient is only closed and kept. It is closed even when the peer has dropped the
+    ''' link, which leaves Connected False.
     ''' </summary>
     Public Shared Function Disconnect() As String
         Try
 
             If TcpClient IsNot Nothing Then
-                If TcpClient.Connected Then
+                If TcpClient.Client IsNot Nothing Then
                     TcpClient.Close()
                     isConnected = False
                 End If
@@ -229,13 +233,14 @@ Public Class Generic
             Dim NetStream As System.Net.Sockets.NetworkStream
             ' Poll waits 1000 microseconds. If it reports readable with nothing available, the
             ' peer has closed the connection, so it reconnects to ultimoDeviceCollegato, which
-            ' must then be set. Connect replaces TcpClient and itself calls Transmit through
-            ' ReadRegister.
+            ' must then be set. The old client is closed, and Connect replaces TcpClient and itself
+            ' calls Transmit through ReadRegister. If the reconnect fails, Nothing is returned.
             If TcpClient.Client.Poll(1000, SelectMode.SelectRead) And TcpClient.Client.Available = 0 Then
                 Dim ip As String = ultimoDeviceCollegato.Ip
                 Dim porta As String = ultimoDeviceCollegato.Porta
                 Dim id As String = ultimoDeviceCollegato.Id
-                Connect(Device.ConnectionType.SocketTcp, ip, porta, "2000", "", "", id)
+                TcpClient.Close()
+                If Connect(Device.ConnectionType.SocketTcp, ip, porta, "2000", "", "", id) <> "Connected" Then Return Nothing
             End If
 
             TcpClient.ReceiveTimeout = Generic.timeoutSocket
@@ -254,6 +259,15 @@ Public Class Generic
                 Dim readbyte As Integer
                 Try
                     readbyte = NetStream.Read(bytes, 0, bytes.Length)
+                    ' A reply may come in pieces: reading goes on until the 6-byte header and the
+                    ' length it gives (bytes 4 and 5) are all in. If the peer closes first, Read
+                    ' returns 0 and the reply is Nothing.
+                    Do While readbyte < 6 + bytes(4) * 256 + bytes(5)
+                        ReDim Preserve bytes(Math.Max(bytes.Length - 1, 5 + bytes(4) * 256 + bytes(5)))
+                        Dim more As Integer = NetStream.Read(bytes, readbyte, bytes.Length - readbyte)
+                        If more = 0 Then Return Nothing
+                        readbyte += more
+                    Loop
                 Catch ex As Exception
                     Return Nothing
                 End Try
@@ -263,8 +277,7 @@ Public Class Generic
                 If bytes(7) >= 128 Then
                     Return Nothing
                 Else
-                    ' Only one Read is made, so at most 151 bytes are seen. The first 9 bytes are
-                    ' dropped and the rest of what that Read delivered is returned.
+                    ' The first 9 bytes are dropped and the rest of what was read is returned.
                     For i As Integer = 9 To readbyte - 1
                         Dim stringa As String
                         stringa = Hex(bytes(i))
@@ -361,7 +374,7 @@ Public Class Generic
         If Data IsNot Nothing Then
             ritorno = Data.ToList
         Else
-            If ritorno Is Nothing Then
+            If Data Is Nothing Then
                 isConnected = False
                 Return Nothing
             End If

@@ -1,6 +1,7 @@
 ''' <summary>
 ''' A loopback listener that plays the device for Generic's calls: it records each request frame
-''' and answers with what reply makes of it, and may close the first connection after one answer.
+''' and answers with what reply makes of it, or closes the connection where that is Nothing. It may
+''' close the first connection after one answer, and may send each answer in two pieces.
 ''' </summary>
 Public Class Peer
     Implements IDisposable
@@ -9,7 +10,7 @@ Public Class Peer
     Public Connections As Integer
     Private ReadOnly Listener As New TcpListener(IPAddress.Loopback, 0)
 
-    Public Sub New(ByVal reply As Func(Of Byte(), Byte()), Optional ByVal closeFirst As Boolean = False)
+    Public Sub New(ByVal reply As Func(Of Byte(), Byte()), Optional ByVal closeFirst As Boolean = False, Optional ByVal split As Boolean = False)
         Listener.Start()
         Port = DirectCast(Listener.LocalEndpoint, IPEndPoint).Port.ToString()
         Dim accepting As New Thread(Sub()
@@ -18,7 +19,7 @@ Public Class Peer
                                                 Dim client = Listener.AcceptTcpClient()
                                                 Connections += 1
                                                 Dim once = closeFirst AndAlso Connections = 1
-                                                Dim serving As New Thread(Sub() Serve(client, reply, once))
+                                                Dim serving As New Thread(Sub() Serve(client, reply, once, split))
                                                 serving.IsBackground = True
                                                 serving.Start()
                                             Loop
@@ -29,7 +30,7 @@ Public Class Peer
         accepting.Start()
     End Sub
 
-    Private Sub Serve(ByVal client As TcpClient, ByVal reply As Func(Of Byte(), Byte()), ByVal once As Boolean)
+    Private Sub Serve(ByVal client As TcpClient, ByVal reply As Func(Of Byte(), Byte()), ByVal once As Boolean, ByVal split As Boolean)
         Using client
             Dim buffer(300) As Byte
             Try
@@ -41,7 +42,11 @@ Public Class Peer
                         Frames.Add(frame)
                     End SyncLock
                     Dim answer = reply(frame)
-                    client.GetStream().Write(answer, 0, answer.Length)
+                    If answer Is Nothing Then Exit Do
+                    Dim first = If(split, 8, answer.Length)
+                    client.GetStream().Write(answer, 0, first)
+                    Thread.Sleep(If(split, 100, 0))
+                    client.GetStream().Write(answer, first, answer.Length - first)
                 Loop Until once
             Catch ex As IOException
             End Try
