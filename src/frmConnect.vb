@@ -10,6 +10,17 @@ Public Class frmConnect
     Private Sub NetbiosName_btn_Click(sender As Object, e As EventArgs) Handles NetbiosName_btn.Click
         Dim values As New List(Of Byte)
 
+        ' Every octet is checked before the first write, so that nothing is written if one is out
+        ' of range.
+        For Each field As String In {"IPAddress_txt", "SubnetMask_txt", "Gateway_txt"}
+            For i = 1 To 4
+                Dim octet As Double = Val(Me.Controls.Find(field & i, True)(0).Text)
+                If octet < 0 Or octet > 255 Then
+                    MsgBox("IP address, subnet mask and gateway must be included between 0 and 255")
+                    Exit Sub
+                End If
+            Next
+        Next
 
 
 
@@ -38,8 +49,7 @@ Public Class frmConnect
         Next
         WriteEprom(StatusBarDevice.Items.Item(1).Text.Substring(16), &HB9, values.ToArray)
 
-        ' 12 bytes from &H80 in order IP, mask, gateway; an octet above 255 throws before this
-        ' write.
+        ' 12 bytes from &H80 in order IP, mask, gateway.
         values = New List(Of Byte)
         Dim name As String = ""
         For i = 1 To 4

@@ -118,17 +118,23 @@ Public Class JobTests
     Public Sub FrmConnect_WritesNameTimeoutAndAddresses()
         Dim closed As Boolean
         Dim shown As List(Of String) = Nothing
+        Dim before = Stub.Eeprom.ToArray()
+        Dim afterOctet256 As Byte() = Nothing
         Searching(Sub(search) shown = Connecting(search, Sub(connect)
                                                              connect.NetbiosName_txt.Text = "NEWNAME"
                                                              connect.SocketTimeout_txt.Text = "45"
-                                                             Dim values = "127.0.0.1.255.255.0.0.127.0.0.254".Split("."c)
+                                                             Dim values = "127.0.0.1.255.255.0.0.127.0.0.256".Split("."c)
                                                              For i = 0 To 11
                                                                  connect.Controls.Find({"IPAddress_txt", "SubnetMask_txt", "Gateway_txt"}(i \ 4) & (i Mod 4 + 1), True)(0).Text = values(i)
                                                              Next
                                                              connect.NetbiosName_btn.PerformClick()
+                                                             afterOctet256 = Stub.Eeprom.ToArray()
+                                                             connect.Gateway_txt4.Text = "254"
+                                                             connect.NetbiosName_btn.PerformClick()
                                                              closed = Not connect.Visible
                                                          End Sub))
-        Assert.Equal({"Connected", "frmMessage"}, shown)
+        Assert.Equal({"Connected", "IP address, subnet mask and gateway must be included between 0 and 255", "frmMessage"}, shown)
+        Assert.Equal(before, afterOctet256)
         Assert.True(closed)
         Assert.Equal(Encoding.ASCII.GetBytes("NEWNAME").Concat(New Byte(8) {}), Stored(&H9C, 16))
         Assert.Equal({52, 53, 0, 0}, Stored(&HB9, 4))
