@@ -114,7 +114,8 @@ Public Class frmSearch
             Dim receiveEndPoint As New IPEndPoint(IPAddress.Any, 0)
             Dim remoteEP As EndPoint = receiveEndPoint
 
-            ' Buffer is 256 bytes. A larger datagram raises error 10040, handled below.
+            ' Buffer is 256 bytes. A larger datagram raises error 10040, handled below: the buffer
+            ' then holds its first 256 bytes. After any other error nothing is shown.
             Dim recData As Byte() = New Byte(255) {}
             Dim recMessage As String = ""
 
@@ -125,9 +126,10 @@ Public Class frmSearch
 
                 ' 10040 - The datagram was too large to fit into the receive buffer.
                 If ex.ErrorCode = 10040 Then
-                    recMessage += "[truncado]"
+                    recMessage = System.Text.Encoding.Default.GetString(recData) + "[truncado]"
                 Else
                     MsgBox("Error '" + ex.ErrorCode.ToString() + "' " + ex.Message, MsgBoxStyle.Critical, "Error receive data")
+                    Continue While
                 End If
             End Try
 
@@ -344,7 +346,7 @@ Public Class frmSearch
 
             frmConnect.Address_txt.Text = modbusAddress
             ' The 12 bytes at &H80 are IP (0-3), mask (4-7) and gateway (8-11). Nothing returned
-            ' ends the handler before the dialog is shown.
+            ' from this or the two reads below ends the handler before the dialog is shown.
             ritornoContent = readEprom(modbusAddress, &H80, 12)
             If ritornoContent Is Nothing Then
                 MessageBox.Show("Errore connessione al device", "Errore", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -366,6 +368,10 @@ Public Class frmSearch
             ' Four ASCII digits are parsed with Val, so "2000" gives 2000. Val stops at the first
             ' non-numeric character.
             ritornoContent = readEprom(frmConnect.Address_txt.Text, &HB9, 4)
+            If ritornoContent Is Nothing Then
+                MessageBox.Show("Errore connessione al device", "Errore", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
+            End If
             stringa = ""
             For i As Integer = 0 To 3
                 stringa += Chr(ritornoContent(i))
@@ -373,6 +379,10 @@ Public Class frmSearch
             frmConnect.SocketTimeout_txt.Text = Val(stringa)
             ' Only the first 15 of the 17 characters read make up the name.
             ritornoContent = readEprom(frmConnect.Address_txt.Text, &H9C, 17)
+            If ritornoContent Is Nothing Then
+                MessageBox.Show("Errore connessione al device", "Errore", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
+            End If
             stringa = ""
             For i As Integer = 0 To 14
                 stringa += Chr(ritornoContent(i))
@@ -428,8 +438,8 @@ Public Class frmSearch
 
             Dim address As String = ""
             Dim byteAddress(3) As Byte
-            ' hideConnect reconnects and rebuilds ultimoDeviceCollegato. If that object is not
-            ' available, reading Id throws and the handler exits without writing.
+            ' hideConnect reconnects and rebuilds ultimoDeviceCollegato, or clears it when the
+            ' connection fails. Reading Id then throws and the handler exits without writing.
             hideConnect(sender, e)
             Try
                 address = ultimoDeviceCollegato.Id
@@ -483,6 +493,8 @@ Public Class frmSearch
             msgAnswert = ReadRegister(modbusAddress, 0, 1).ToString()
 
             ultimoDeviceCollegato = New Device(Device.ConnectionType.SocketTcp, root.Nodes(3).Text.Split(New Char() {" "c})(2), dataIp, "502", root.Nodes(1).Text.Split(" "c)(1), "", 0, 0, Parity.None, StopBits.None, Handshake.None, root.Text.Split(">")(1))
+        Else
+            ultimoDeviceCollegato = Nothing
         End If
 
         writeStatusBar(status, 2)
@@ -512,8 +524,11 @@ Public Class frmSearch
         If Port_list.Text = "TCP/IP" Then
 
             Dim searchmaskAddress As IPAddress
-            ' Parse throws on an invalid mask, whereas search_Click checks it with TryParse.
-            searchmaskAddress = System.Net.IPAddress.Parse(SearchMask_txt.Text)
+            ' An invalid mask is checked with TryParse, as in search_Click.
+            If Not IPAddress.TryParse(SearchMask_txt.Text, searchmaskAddress) Then
+                MessageBox.Show("Search Mask Not Valide")
+                Return
+            End If
             Dim endPoint As New IPEndPoint(searchmaskAddress, 30718)
             Dim sendBuf As Byte() = System.Text.Encoding.Default.GetBytes("0001")
             socket.SendTo(sendBuf, sendBuf.Length, SocketFlags.None, endPoint)
