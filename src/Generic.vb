@@ -5,7 +5,7 @@ Imports System.IO.Ports
 ''' TcpClient.
 ''' </summary>
 Public Class Generic
-    Public Shared Function Connect(ByVal connectionMode As Device.ConnectionType, ByVal ip As String, ByVal port As String, ByVal timeout As String, ByVal portName As String, ByVal buadRate As String, ByVal deviceId As String, Optional ByVal databits As Integer = 8, Optional ByVal stopbits As System.IO.Ports.StopBits = StopBits.One, Optional ByVal parity As Parity = Parity.None, Optional ByVal handshale As Handshake = Handshake.None) As String
+    Public Shared Function Connect(ByVal connectionMode As Device.ConnectionType, ByVal ip As String, ByVal port As String, ByVal timeout As String, ByVal portName As String, ByVal baudRate As String, ByVal deviceId As String, Optional ByVal databits As Integer = 8, Optional ByVal stopbits As System.IO.Ports.StopBits = StopBits.One, Optional ByVal parity As Parity = Parity.None, Optional ByVal handshake As Handshake = Handshake.None) As String
         Dim return_val As String
         return_val = ""
         ' This is set first because Transmit, used by the probe read below, branches on

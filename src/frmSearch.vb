@@ -16,7 +16,7 @@ Public Class frmSearch
     ''' <summary>
     ''' Stop flag read by the receive thread.
     ''' </summary>
-    Dim [out] As Boolean = False
+    Dim stopReceive As Boolean = False
     Dim directIP As String
     Dim messageContent As String
 
@@ -25,7 +25,7 @@ Public Class frmSearch
     Dim stringa As String
     Dim pos As Integer
 
-    Private Sub Form1_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmSearch_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
 
 
 
@@ -63,7 +63,7 @@ Public Class frmSearch
         socket.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.Broadcast, True)
 
 
-        [out] = False
+        stopReceive = False
         thread = New Thread(AddressOf ReceiveData)
         thread.Start()
 
@@ -110,7 +110,7 @@ Public Class frmSearch
 
         ' The flag is only checked between datagrams, because ReceiveFrom blocks until one
         ' arrives.
-        While Not [out]
+        While Not stopReceive
             Dim receiveEndPoint As New IPEndPoint(IPAddress.Any, 0)
             Dim remoteEP As EndPoint = receiveEndPoint
 
@@ -149,7 +149,7 @@ Public Class frmSearch
 
 
         Bind_panel.Visible = True
-        [out] = True
+        stopReceive = True
 
         If (Not thread Is Nothing) Then
             thread.Abort()
@@ -158,8 +158,8 @@ Public Class frmSearch
 
     End Sub
 
-    Private Sub Form1_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        [out] = True
+    Private Sub frmSearch_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        stopReceive = True
         If (Not thread Is Nothing) Then
             thread.Abort()
         End If
@@ -228,13 +228,13 @@ Public Class frmSearch
 
     End Sub
 
-#Region "Treview Mouse Event"
-    Private Sub GetLcocalIP_Click(sender As System.Object, e As System.EventArgs) Handles GetLocalIp_btn.Click
+#Region "Treeview Mouse Event"
+    Private Sub GetLocalIP_Click(sender As System.Object, e As System.EventArgs) Handles GetLocalIp_btn.Click
 
 
         'nel caso lancio la funzione da VB6 devo controllare se ci sono più schede
         ' di rete in modo tale da individuare quella con la configurazione statica
-        ' VB.Net passa alpriìmo Address 
+        ' VB.Net passa al primo Address 
         'Cerco il SO  
 
         Dim osInfo As String = My.Computer.Info.OSFullName
@@ -265,7 +265,7 @@ Public Class frmSearch
 
     Private Sub connecttodevice_Click(sender As System.Object, e As System.EventArgs) Handles connectdevice_item.Click
         Dim root As TreeNode
-        Dim msgAnswert As String
+        Dim msgAnswer As String
 
         ' A root or a child node may be selected. All actions work on the root.
         If Controller_treeview.SelectedNode.Parent Is Nothing Then
@@ -295,7 +295,7 @@ Public Class frmSearch
 
             'Lettura versione software
             modbusAddress = Mid(root.Nodes(3).Text, 17)
-            msgAnswert = ReadRegister(modbusAddress, 1, 2).ToString()
+            msgAnswer = ReadRegister(modbusAddress, 1, 2).ToString()
             vstring = ""
 
             responseAsc = New List(Of Byte)
@@ -306,7 +306,7 @@ Public Class frmSearch
             responseAsc = New List(Of Byte)
 
             'Lettura configurazione   
-            msgAnswert = ""
+            msgAnswer = ""
 
             statusResponse = readEprom(modbusAddress, 19, 1)
             vrisponse = statusResponse(0)
@@ -465,7 +465,7 @@ Public Class frmSearch
     End Sub
     Private Sub hideConnect(sender As Object, e As EventArgs)
         Dim root As TreeNode
-        Dim msgAnswert As String
+        Dim msgAnswer As String
         Dim msgAsc As String
 
         If Controller_treeview.SelectedNode.Parent Is Nothing Then
@@ -485,12 +485,12 @@ Public Class frmSearch
 
             'Lettura versione software
             modbusAddress = Mid(root.Nodes(3).Text, 17)
-            msgAnswert = ReadRegister(modbusAddress, 1, 2).ToString()
+            msgAnswer = ReadRegister(modbusAddress, 1, 2).ToString()
             vstring = ""
 
             msgAsc = ""
-            msgAnswert = readEprom(modbusAddress, 19, 1).ToString()
-            msgAnswert = ReadRegister(modbusAddress, 0, 1).ToString()
+            msgAnswer = readEprom(modbusAddress, 19, 1).ToString()
+            msgAnswer = ReadRegister(modbusAddress, 0, 1).ToString()
 
             ultimoDeviceCollegato = New Device(Device.ConnectionType.SocketTcp, root.Nodes(3).Text.Split(New Char() {" "c})(2), dataIp, "502", root.Nodes(1).Text.Split(" "c)(1), "", 0, 0, Parity.None, StopBits.None, Handshake.None, root.Text.Split(">")(1))
         Else
