@@ -279,28 +279,13 @@ Public Class Generic
                 Else
                     ' The first 9 bytes are dropped and the rest of what was read is returned.
                     For i As Integer = 9 To readbyte - 1
-                        Dim stringa As String
-                        stringa = Hex(bytes(i))
-
                         ReadBytes.Add(bytes(i))
                     Next
                     Return ReadBytes.ToArray
 
                 End If
             Else
-
-                If NetStream.CanRead Then
-                    If NetStream.CanWrite Then
-
-                    Else
-                    End If
-                Else
-
-                End If
-
-                Dim ritorno() As Byte
-                ritorno = {CByte("h")}
-                Return ritorno
+                Return {CByte("h")}
             End If
         End If
 
@@ -336,13 +321,6 @@ Public Class Generic
             Return Nothing
         End If
 
-        Dim ad As Integer
-        ad = Buf.Count
-        Dim testvar As String = ""
-        For i As Integer = 0 To ad - 1
-            testvar = testvar & Buf(i).ToString & " "
-        Next
-
         Return New List(Of Byte)(Data)
 
     End Function
@@ -364,20 +342,18 @@ Public Class Generic
         Buf.Add(CByte(posizione))
         Buf.Add(CByte(valori.Count))
         For Each valoreByte As Byte In valori
-            Buf.Add(CByte(Convert.ToInt16(valoreByte)))
+            Buf.Add(valoreByte)
         Next
 
         Dim Data() As Byte
 
         Data = Transmit(Buf, ind)
-        Dim ritorno = New List(Of Byte)()
+        Dim ritorno As List(Of Byte)
         If Data IsNot Nothing Then
             ritorno = Data.ToList
         Else
-            If Data Is Nothing Then
-                isConnected = False
-                Return Nothing
-            End If
+            isConnected = False
+            Return Nothing
         End If
         Return ritorno
     End Function
@@ -404,13 +380,6 @@ Public Class Generic
             isConnected = False
             Return Nothing
         End If
-
-        Dim ad As Integer
-        ad = buf.Count
-        Dim testvar As String = ""
-        For i As Integer = 0 To ad - 1
-            testvar = testvar & buf(i).ToString & " "
-        Next
 
         Return New List(Of Byte)(Data)
 
@@ -462,7 +431,7 @@ Public Class Generic
         buf.Add(CByte(byteLSB))
         buf.Add(CByte(valori.Count))
         For Each valoreByte As Byte In valori
-            buf.Add(CByte(Convert.ToInt16(valoreByte)))
+            buf.Add(valoreByte)
         Next
 
 
