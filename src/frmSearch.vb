@@ -135,7 +135,7 @@ Public Class frmSearch
 
             receiveEndPoint = remoteEP
             directIP = receiveEndPoint.Address.ToString
-            messageContent = recMessage.ToString
+            messageContent = recMessage
             ' Invoke is synchronous, so directIP and messageContent are not overwritten by the
             ' next datagram until UpdateTextMessage has read them.
             Controller_treeview.Invoke(New System.EventHandler(AddressOf UpdateTextMessage))
@@ -296,18 +296,11 @@ Public Class frmSearch
             'Lettura versione software
             modbusAddress = Mid(root.Nodes(3).Text, 17)
             msgAnswer = ReadRegister(modbusAddress, 1, 2).ToString()
-            vstring = ""
-
-            responseAsc = New List(Of Byte)
             responseAsc = ReadRegister(modbusAddress, 1, 2)
             ' Hex does not pad, so a byte of &H05 adds "5", not "05".
-            vstring = Hex(responseAsc(0)).ToString() + Hex(responseAsc(1)).ToString + Hex(responseAsc(2)).ToString + Hex(responseAsc(3)).ToString
-
-            responseAsc = New List(Of Byte)
+            vstring = Hex(responseAsc(0)) + Hex(responseAsc(1)) + Hex(responseAsc(2)) + Hex(responseAsc(3))
 
             'Lettura configurazione   
-            msgAnswer = ""
-
             statusResponse = readEprom(modbusAddress, 19, 1)
             vrisponse = statusResponse(0)
             ' The byte is assigned to a String, so it is compared as decimal text ("85", "86").
@@ -323,7 +316,6 @@ Public Class frmSearch
             End If
 
             'Lettura status device
-            responseAsc = New List(Of Byte)
             responseAsc = ReadRegister(modbusAddress, 0, 1)
             ' The two bytes are joined as decimal text with no separator. For example, 0 and 255
             ' give "0255", 0 and 90 give "090", and 0 and 101 give "0101".
@@ -437,7 +429,6 @@ Public Class frmSearch
 
 
             Dim address As String = ""
-            Dim byteAddress(3) As Byte
             ' hideConnect reconnects and rebuilds ultimoDeviceCollegato, or clears it when the
             ' connection fails. Reading Id then throws and the handler exits without writing.
             hideConnect(sender, e)
@@ -447,11 +438,6 @@ Public Class frmSearch
                 Exit Sub
             End Try
 
-            byteAddress(0) = myIP.GetAddressBytes(1)
-            byteAddress(1) = myIP.GetAddressBytes(0)
-            byteAddress(2) = myIP.GetAddressBytes(3)
-            byteAddress(3) = 0
-            byteAddress(3) = myIP.GetAddressBytes(2)
             ' The four bytes are written in GetAddressBytes order (most significant first) at
             ' &H80, the same place the connect handler reads the IP from.
             WriteEprom(address, &H80, myIP.GetAddressBytes)
@@ -466,7 +452,6 @@ Public Class frmSearch
     Private Sub hideConnect(sender As Object, e As EventArgs)
         Dim root As TreeNode
         Dim msgAnswer As String
-        Dim msgAsc As String
 
         If Controller_treeview.SelectedNode.Parent Is Nothing Then
             root = Controller_treeview.SelectedNode
@@ -479,16 +464,12 @@ Public Class frmSearch
         Dim status As String = Connect(Device.ConnectionType.SocketTcp, dataIp, "502", "2000", "", "", addressModbusCn, 8, StopBits.One, Parity.None, Handshake.None)
 
         If status = "Connected" Then
-            Dim vstring As String
             Dim modbusAddress As String
 
 
             'Lettura versione software
             modbusAddress = Mid(root.Nodes(3).Text, 17)
             msgAnswer = ReadRegister(modbusAddress, 1, 2).ToString()
-            vstring = ""
-
-            msgAsc = ""
             msgAnswer = readEprom(modbusAddress, 19, 1).ToString()
             msgAnswer = ReadRegister(modbusAddress, 0, 1).ToString()
 
@@ -517,7 +498,6 @@ Public Class frmSearch
 
         ' Blocks the UI thread for 5 s before the new search broadcast is sent.
         Thread.Sleep(5000)
-        Dim numnode As Integer = Controller_treeview.Nodes.Count
         Controller_treeview.Nodes.Clear()
         cont = 0
 
