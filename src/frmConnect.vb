@@ -22,9 +22,6 @@ Public Class frmConnect
             Next
         Next
 
-
-
-        values = New List(Of Byte)
         ' Always 16 bytes: shorter names are padded with zeros, longer ones cut.
         For i = 1 To 16
             If (i <= Len(NetbiosName_txt.Text)) Then
@@ -51,10 +48,8 @@ Public Class frmConnect
 
         ' 12 bytes from &H80 in order IP, mask, gateway.
         values = New List(Of Byte)
-        Dim name As String = ""
         For i = 1 To 4
             Dim temp As TextBox = Me.Controls.Find("IPAddress_txt" & i, True)(0)
-            name = name + temp.Text & "."
             values.Add(Val(temp.Text))
         Next
 
@@ -81,9 +76,6 @@ Public Class frmConnect
 
     Sub delay(ByVal millisecondi As Long)
         Dim dataOra As Date = Now
-        dataOra.AddMilliseconds(1.1574074074074074E-08)
-        dataOra = Now
-        dataOra = dataOra.AddMilliseconds(1.1574074074074074E-08)
 
         Dim fine As Date = dataOra.AddMilliseconds(millisecondi)
         ' DoEvents lets the buttons be clicked again during the wait.
