@@ -115,7 +115,8 @@ Public Class frmSearch
             Dim remoteEP As EndPoint = receiveEndPoint
 
             ' Buffer is 256 bytes. A larger datagram raises error 10040, handled below: the buffer
-            ' then holds its first 256 bytes. After any other error nothing is shown.
+            ' then holds its first 256 bytes. After any other error the message box is shown and
+            ' nothing is added to the tree.
             Dim recData As Byte() = New Byte(255) {}
             Dim recMessage As String = ""
 
